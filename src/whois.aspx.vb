@@ -82,6 +82,7 @@ Public Class whois
         strWebStream = WebResponse.GetResponseStream()
         strRead = New System.IO.StreamReader(strWebStream, System.Text.Encoding.Default)
         aaa1 = strRead.ReadToEnd()
+        WebResponse.Close()
         Dim w, x, y As Integer
         w = InStr(aaa1, "<!-- start -->")
         x = InStr(aaa1, "<!-- end -->")

@@ -40,6 +40,7 @@ Public Class whois1
         strWebStream = WebResponse.GetResponseStream()
         strRead = New System.IO.StreamReader(strWebStream, System.Text.Encoding.Default)
         aaa1 = strRead.ReadToEnd()
+        WebResponse.Close()
         Dim w, x, y As Integer
         w = InStr(aaa1, "<b>域名查询结果</b>") '开始
         w = w + 215

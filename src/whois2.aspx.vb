@@ -42,6 +42,7 @@ Public Class whois2
         strWebStream = WebResponse.GetResponseStream()
         strRead = New System.IO.StreamReader(strWebStream, System.Text.Encoding.UTF8)
         aaa1 = strRead.ReadToEnd()
+        WebResponse.Close()
         Dim w, x, y As Integer
         w = InStr(aaa1, "继续查询") '开始
         w = w + 15

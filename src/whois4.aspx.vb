@@ -49,6 +49,7 @@ Public Class whois4  '中文通用域名
         mystream = myhb.GetResponseStream()
         srmyurl = New StreamReader(mystream, System.Text.Encoding.Default)
         bodys = srmyurl.ReadToEnd()
+        myhb.Close()
         Shangbiaoa = InStr(bodys, "继续查询")
         Shangbiaoa = Shangbiaoa + 15
         Shangbiaob = InStr(bodys, "返回首页")

@@ -53,6 +53,7 @@ Public Class whois5   '通用网址
         mystream = myhb.GetResponseStream()
         srmyurl = New StreamReader(mystream, System.Text.Encoding.Default)
         bodys = srmyurl.ReadToEnd()
+        myhb.Close()
 
         '下面这一行代码是从网页上截取一段来分析来的（判断字符串位置）
         Shangbiaoa = InStr(bodys, "继续查询")

@@ -49,6 +49,7 @@ Public Class whois6
         mystream = myhb.GetResponseStream()
         srmyurl = New StreamReader(mystream, System.Text.Encoding.Default)
         bodys = srmyurl.ReadToEnd()
+        myhb.Close()
         Shangbiaoa = InStr(bodys, "<!--实名whois Start-->")
         Shangbiaob = InStr(bodys, "<!--实名whois End-->")
         shuzichangdu = Shangbiaob - Shangbiaoa

@@ -4,8 +4,8 @@
 # server (9001) and nginx (8180). Stops what it started when it ends.
 set -e
 cd "$(dirname "$0")"
-dotnet build -nologo -v q src/WebApplicationppppppppp.vbproj
-dotnet build -nologo -v q stubs/WhoisServer/WhoisServer.vbproj
+dotnet build -nologo -v q -clp:ErrorsOnly src/WebApplicationppppppppp.vbproj
+dotnet build -nologo -v q -clp:ErrorsOnly stubs/WhoisServer/WhoisServer.vbproj
 [ -f src/App_Data/reg.db ] || sqlite3 src/App_Data/reg.db < src/App_Data/schema.sql
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 trap exit INT TERM

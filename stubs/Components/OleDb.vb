@@ -6,9 +6,9 @@ Imports Mono.Data.Sqlite
 Namespace OleDb
 
     Public Enum OleDbType
-        [Integer] = 3
-        [Char] = 129
-        VarChar = 200
+        [Integer]
+        [Char]
+        VarChar
     End Enum
 
     Public Class OleDbConnection

@@ -16,6 +16,8 @@
     <p>其它说明：<br /><asp:TextBox id="TextBox1" runat="server" TextMode="MultiLine" Rows="5" Columns="40" />
       <asp:RegularExpressionValidator id="RegularExpressionValidator3" runat="server" ControlToValidate="TextBox1" ValidationExpression="[\s\S]{0,200}" ErrorMessage="其它说明最多 200 个字" /></p>
     <p><input type="submit" id="Button1" runat="server" value="提交申请" /> <asp:Label id="msg" runat="server" /></p>
+    <%-- Mono writes the button's own validating onclick with broken quotes, so it is set again here. --%>
+    <script type="text/javascript">document.getElementById('Button1').onclick = function () { return typeof (Page_ClientValidate) != 'function' || Page_ClientValidate(); };</script>
   </form>
 </body>
 </html>

@@ -2,10 +2,10 @@
 <html>
 <head><meta charset="utf-8"><title>中文域名查询结果</title></head>
 <body>
-  <p><asp:Label id="Label2" runat="server" /></p>
-  <p><asp:Label id="myvit" runat="server" /></p>
-  <p><asp:Label id="ucdos" runat="server" /></p>
-  <p><asp:Label id="ElapsedLabel" runat="server" /></p>
+  <div><asp:Label id="Label2" runat="server" /></div>
+  <div><asp:Label id="myvit" runat="server" /></div>
+  <div><asp:Label id="ucdos" runat="server" /></div>
+  <div><asp:Label id="ElapsedLabel" runat="server" /></div>
   <p><a href="index.aspx">返回查询</a></p>
 </body>
 </html>

@@ -40,12 +40,11 @@ Namespace OleDb
 
     Public Class OleDbParameter
         Public ParameterName As String
-        Public OleDbType As OleDbType
         Public Value As Object
 
+        ' The type is not kept: SQLite takes each value as it comes.
         Public Sub New(ByVal name As String, ByVal dataType As OleDbType)
             ParameterName = name
-            OleDbType = dataType
         End Sub
     End Class
 

@@ -45,8 +45,11 @@ Public Class admin
             sqlCommand = New OleDb.OleDbCommand(sqlstring, MyConnection)
             sqlCommand.Parameters.Add(New OleDb.OleDbParameter("@编号", OleDb.OleDbType.Integer))
             sqlCommand.Parameters("@编号").Value = idm
-            sqlCommand.ExecuteNonQuery()
-            MyConnection.Close()
+            Try
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                MyConnection.Close()
+            End Try
         End If
         If Session("admin") = System.Configuration.ConfigurationSettings.AppSettings("后台密码") Then
             TextBox1.Visible = False

@@ -43,6 +43,8 @@ Public Class RegisterPage
     End Sub
 
     Private Sub Button1_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.ServerClick
+        ' The validators show their messages on the page when a field is empty or malformed.
+        If IsValid = False Then Exit Sub
         Dim myConn As OleDb.OleDbConnection, myCommand As OleDb.OleDbCommand
         Dim provider, source, strConn As String
         Dim sql_t As String
@@ -76,9 +78,12 @@ Public Class RegisterPage
         ' Only the remarks text is escaped before storage; name, phone and e-mail are stored
         ' exactly as typed.
         myCommand.Parameters("@其它说明").Value = EscapeHtml(TextBox1.Text)
-        myCommand.ExecuteNonQuery()
-        '关闭数据连接
-        myConn.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            '关闭数据连接
+            myConn.Close()
+        End Try
 
         ' The mail server login and the From address both come from the same setting, 信箱名.
         Dim sTemp1, FromMail, usernameM, psw, hosturl, Email, u As String

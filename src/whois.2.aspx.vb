@@ -309,12 +309,11 @@ Public Class WebForm3
         If IsValid = False Then
             Response.Write("<script language=javascript>alert('你要查询的域名格式错:\n中文域名必须要包括一个汉字.\n通用域名只能由汉字、字母、-及数字组成，-不能出现连续及不能出现在开头或结尾。');window.location='index.aspx';</script>")
         Else
-            If TextBox5.Text = "" Then
+            ' SelectedItem is Nothing when no suffix is selected in ListBox1, so that gets the same alert.
+            If TextBox5.Text = "" Or ListBox1.SelectedItem Is Nothing Then
                 Response.Write("<script language=javascript>alert('请你输入要查询的域名再按提交');window.location='index.aspx';</script>")
             Else
                 Session("sesDatacn") = TextBox5.Text
-                ' This needs an item selected in ListBox1, because SelectedItem is Nothing when
-                ' none is.
                 Session("sesDatacn1") = ListBox1.SelectedItem.Value
 
                 Response.Redirect("whois4.aspx")

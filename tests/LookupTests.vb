@@ -66,6 +66,7 @@ Public Class LookupTests
         Const empty = "alert('请你输入要查询的域名再按提交');window.location='index.aspx';"
         Assert.Contains(empty, browser.Submit("index.aspx", "TextBox1", "", "Button1", "查询"))
         Assert.Contains(empty, browser.Submit("index.aspx", "TextBox4", "", "Button2", "查询"))
+        Assert.Contains(empty, browser.Submit("index.aspx", "TextBox5", "中国", "ListBox1", Nothing, "Button3", "查询"))
         Assert.Contains("alert('请你输入要查询的实名再按提交')", browser.Submit("index.aspx", "TextBox6", "", "Button4", "查询"))
         Assert.Contains("alert('你要查询的域名格式错:\n你查询的域名只能由字母、-及数字组成", browser.Submit("index.aspx", "TextBox1", "a--b", "Button1", "查询"))
         Assert.Contains("alert('你要查询的域名格式错:\n中文域名必须要包括一个汉字", browser.Submit("index.aspx", "TextBox5", "abc", "Button3", "查询"))

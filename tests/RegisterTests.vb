@@ -19,4 +19,15 @@ Public Class RegisterTests
         Assert.Contains("尊敬的 张三", mail)
         Assert.Contains("网上注册的<font color='#FF0000'>域名 abc.com </font>我们已经受理", mail)
     End Sub
+
+    <Fact>
+    Public Sub PostWithEmptyOrMalformedFieldsIsRefusedOnTheServer()
+        Dim email = "bad" & Guid.NewGuid().ToString("N") & "@"
+        Dim page = New Browser().Submit("reg.aspx?myinfo=域名&domain=abc.com", "Text1", "", "Text4", "010-88886666",
+                                        "Text5", email, "Button1", "提交申请")
+        Assert.DoesNotContain("域名提交成功", page)
+        Assert.Contains("请填写姓名", page)
+        Assert.Contains("电子信箱格式不对", page)
+        Assert.Equal("0", site.Query("select count(*) from 用户注册表 where 电子信箱 = '" & email & "'"))
+    End Sub
 End Class

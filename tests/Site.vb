@@ -70,7 +70,8 @@ Public Class SiteCollection
 End Class
 
 ' A browser without script: it keeps cookies, follows redirects and posts a page's form with what a
-' browser sends (hidden and text fields, ticked boxes, selected options) and the values given.
+' browser sends (hidden and text fields, ticked boxes, selected options) and the values given; a
+' field given as Nothing is left out.
 Public Class Browser
     Private ReadOnly client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()})
     Public Url As String
@@ -92,7 +93,7 @@ Public Class Browser
             form(selected.Groups(1).Value) = WebUtility.HtmlDecode(selected.Groups(2).Value)
         Next
         For i = 0 To fields.Length - 1 Step 2
-            form(fields(i)) = fields(i + 1)
+            If fields(i + 1) Is Nothing Then form.Remove(fields(i)) Else form(fields(i)) = fields(i + 1)
         Next
         Return Read(client.PostAsync(Site.Address & path, New FormUrlEncodedContent(form)).Result)
     End Function

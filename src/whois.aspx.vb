@@ -67,34 +67,34 @@ Public Class whois
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ''读取from.aspx传递过来的查询网址
         'Put user code to initialize the page here
-        Dim zzz = Timer()
-        Dim aaa1 As String, aaa2 As String
+        Dim startTime = Timer()
+        Dim html As String, url As String
         On Error Resume Next
 
-        aaa2 = Session("sesData")
-        Dim WEBClient As System.Net.WebRequest
+        url = Session("sesData")
+        Dim whoisRequest As System.Net.WebRequest
         Dim WebResponse As System.Net.WebResponse
         Dim strWebStream As System.IO.Stream
         Dim strRead As System.IO.StreamReader
-        WEBClient = System.Net.WebRequest.Create(aaa2)
+        whoisRequest = System.Net.WebRequest.Create(url)
 
-        WebResponse = WEBClient.GetResponse()
+        WebResponse = whoisRequest.GetResponse()
         strWebStream = WebResponse.GetResponseStream()
         strRead = New System.IO.StreamReader(strWebStream, System.Text.Encoding.Default)
-        aaa1 = strRead.ReadToEnd()
+        html = strRead.ReadToEnd()
         WebResponse.Close()
         Dim w, x, y As Integer
-        w = InStr(aaa1, "<!-- start -->")
-        x = InStr(aaa1, "<!-- end -->")
+        w = InStr(html, "<!-- start -->")
+        x = InStr(html, "<!-- end -->")
 
         x = x + 15
         y = x - w
-        Dim aaa As String
+        Dim result As String
 
-        aaa = Mid(aaa1, w, y)
-        MsgLabel.Text = aaa
-        Dim zzzz = Timer()
-        MsgsjLabel.Text = "<font color='#800000'> " & FormatNumber((zzzz - zzz) * 1000, 3) & " </font> 毫秒"
+        result = Mid(html, w, y)
+        MsgLabel.Text = result
+        Dim endTime = Timer()
+        MsgsjLabel.Text = "<font color='#800000'> " & FormatNumber((endTime - startTime) * 1000, 3) & " </font> 毫秒"
         If Err.Number <> 0 Then ucdos.Text = "对不起，网页出现错误，请跟网站管理员联系。"
     End Sub
 

@@ -27,52 +27,52 @@ Public Class whois1
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
-        Dim zzz = Timer()
-        Dim aaa1 As String, aaa2 As String
-        aaa2 = Session("wwwnetcn") ''读取from.aspx传递过来的查询网址
+        Dim startTime = Timer()
+        Dim html As String, url As String
+        url = Session("wwwnetcn") ''读取from.aspx传递过来的查询网址
         On Error Resume Next
-        Dim WEBClient As System.Net.WebRequest
+        Dim whoisRequest As System.Net.WebRequest
         Dim WebResponse As System.Net.WebResponse
         Dim strWebStream As System.IO.Stream
         Dim strRead As System.IO.StreamReader
-        WEBClient = System.Net.WebRequest.Create(aaa2)
-        WebResponse = WEBClient.GetResponse()
+        whoisRequest = System.Net.WebRequest.Create(url)
+        WebResponse = whoisRequest.GetResponse()
         strWebStream = WebResponse.GetResponseStream()
         strRead = New System.IO.StreamReader(strWebStream, System.Text.Encoding.Default)
-        aaa1 = strRead.ReadToEnd()
+        html = strRead.ReadToEnd()
         WebResponse.Close()
         Dim w, x, y As Integer
-        w = InStr(aaa1, "<b>域名查询结果</b>") '开始
+        w = InStr(html, "<b>域名查询结果</b>") '开始
         w = w + 215
-        x = InStr(aaa1, "如果您已经是万网的注册用户") '结束
+        x = InStr(html, "如果您已经是万网的注册用户") '结束
         x = x - 258
         y = x - w
 
-        Dim aaa3 As String
-        aaa3 = "<table border='0' cellpadding='0' cellspacing='1' style='border-collapse: collapse' width='450' bgcolor='#000000' id='table1'> " & _
+        Dim tableStart As String
+        tableStart = "<table border='0' cellpadding='0' cellspacing='1' style='border-collapse: collapse' width='450' bgcolor='#000000' id='table1'> " & _
         "<tr> " & _
         "<td bgcolor='#FFFFFF'>"
-        Dim aaa4 As String
-        aaa4 = "</td> " & _
+        Dim tableEnd As String
+        tableEnd = "</td> " & _
         "</tr> " & _
         "</table>"
-        Dim aaa5 As String
-        aaa5 = aaa3 & ReplaceWhoisLinks(Mid(aaa1, w, y)) & aaa4
+        Dim table As String
+        table = tableStart & ReplaceWhoisLinks(Mid(html, w, y)) & tableEnd
 
-        MsgLabel.Text = ReplaceWhoisLinks(aaa5) ''应用ReplaceWhoisLinks函数处理表格
+        MsgLabel.Text = ReplaceWhoisLinks(table) ''应用ReplaceWhoisLinks函数处理表格
 
         ''下面是对意外情况的改写，比如连接超时
-        Dim bbb
-        bbb = InStr(ReplaceWhoisLinks(aaa5), "以下域名连接超时")
-        If bbb <> 0 Then
+        Dim timeoutAt
+        timeoutAt = InStr(ReplaceWhoisLinks(table), "以下域名连接超时")
+        If timeoutAt <> 0 Then
             Label1.Text = "<font color='#FF0000'>域名数据读取比较麻烦，请您重试几次.........</font><script> if (confirm('查询域名时最少有一个whois连接超时，请点击确定重试')) window.location.replace('whois1.aspx') </script>"
         Else
             Label1.Text = ""
         End If
         If Err.Number <> 0 Then ucdos.Text = "对不起，网页出现错误，请跟网站管理员联系。"
 
-        Dim zzzz = Timer()
-        MsgsjLabel.Text = "<font color='#800000'> " & FormatNumber((zzzz - zzz) * 1000, 3) & " </font> 毫秒"
+        Dim endTime = Timer()
+        MsgsjLabel.Text = "<font color='#800000'> " & FormatNumber((endTime - startTime) * 1000, 3) & " </font> 毫秒"
 
     End Sub
     Public Function ReplaceWhoisLinks(ByRef aaa1 As String)

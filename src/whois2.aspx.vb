@@ -27,44 +27,44 @@ Public Class whois2
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
-        Dim zzz = Timer()
-        Dim aaa1 As String, aaa2 As String
+        Dim startTime = Timer()
+        Dim html As String, url As String
         On Error Resume Next
 
-        aaa2 = Session("sesData") ''读取from传递过来的查询网址
+        url = Session("sesData") ''读取from传递过来的查询网址
         Dim domainText As String = Server.HtmlEncode(Session("sesData2"))
-        Dim WEBClient As System.Net.WebRequest
+        Dim whoisRequest As System.Net.WebRequest
         Dim WebResponse As System.Net.WebResponse
         Dim strWebStream As System.IO.Stream
         Dim strRead As System.IO.StreamReader
-        WEBClient = System.Net.WebRequest.Create(aaa2)
-        WebResponse = WEBClient.GetResponse()
+        whoisRequest = System.Net.WebRequest.Create(url)
+        WebResponse = whoisRequest.GetResponse()
         strWebStream = WebResponse.GetResponseStream()
         strRead = New System.IO.StreamReader(strWebStream, System.Text.Encoding.UTF8)
-        aaa1 = strRead.ReadToEnd()
+        html = strRead.ReadToEnd()
         WebResponse.Close()
         Dim w, x, y As Integer
-        w = InStr(aaa1, "继续查询") '开始
+        w = InStr(html, "继续查询") '开始
         w = w + 15
-        x = InStr(aaa1, "返回首页") '结束
+        x = InStr(html, "返回首页") '结束
         x = x - 55
 
         y = x - w
-        myvit.Text = ReplaceTableStyles(Mid(aaa1, w, y)) ''应用ReplaceTableStyles函数处理表格
+        myvit.Text = ReplaceTableStyles(Mid(html, w, y)) ''应用ReplaceTableStyles函数处理表格
 
         ''下面是对意外情况的改写
-        Dim bbb, bbb2, bbb3, bbb4
-        bbb = InStr(myvit.Text, "域名状态")
-        If bbb <> 0 Then : Label2.Text = "你查询的域名<font color='#FF0000'> " & domainText & " </font>已经被注册，以下是注册者资料" : End If
-        bbb2 = InStr(myvit.Text, "经主管部门批准您申请的域名已经被列入限制注册名单")
-        If bbb2 <> 0 Then : Label2.Text = "你查询的域名<font color='#FF0000'> " & domainText & " </font>已经被列入限制注册名单，根据有关规定,此类域名不能通过联机注册，如果你是政府机关还是有希望注册的" : myvit.Text = "" : End If
-        bbb3 = InStr(myvit.Text, "你所查询的信息不存在")
-        If bbb3 <> 0 Then : Label2.Text = "你查询的地域域名<font color='#FF0000'> " & domainText & " </font>还没有被注册  <a href=""reg.aspx?myinfo=地域域名&domain=" & domainText & """><u>点击这里立即注册</u></a>" : myvit.Text = "" : End If
-        bbb4 = InStr(myvit.Text, "对不起，您申请的域名限制注册")
-        If bbb4 <> 0 Then : Label2.Text = "你查询的域名<font color='#FF0000'> " & domainText & " </font>限制注册..." : myvit.Text = "" : End If
+        Dim registeredAt, listedAt, freeAt, restrictedAt
+        registeredAt = InStr(myvit.Text, "域名状态")
+        If registeredAt <> 0 Then : Label2.Text = "你查询的域名<font color='#FF0000'> " & domainText & " </font>已经被注册，以下是注册者资料" : End If
+        listedAt = InStr(myvit.Text, "经主管部门批准您申请的域名已经被列入限制注册名单")
+        If listedAt <> 0 Then : Label2.Text = "你查询的域名<font color='#FF0000'> " & domainText & " </font>已经被列入限制注册名单，根据有关规定,此类域名不能通过联机注册，如果你是政府机关还是有希望注册的" : myvit.Text = "" : End If
+        freeAt = InStr(myvit.Text, "你所查询的信息不存在")
+        If freeAt <> 0 Then : Label2.Text = "你查询的地域域名<font color='#FF0000'> " & domainText & " </font>还没有被注册  <a href=""reg.aspx?myinfo=地域域名&domain=" & domainText & """><u>点击这里立即注册</u></a>" : myvit.Text = "" : End If
+        restrictedAt = InStr(myvit.Text, "对不起，您申请的域名限制注册")
+        If restrictedAt <> 0 Then : Label2.Text = "你查询的域名<font color='#FF0000'> " & domainText & " </font>限制注册..." : myvit.Text = "" : End If
 
-        Dim zzzz = Timer()
-        MsgsjLabel.Text = "<font color='#800000'> " & FormatNumber((zzzz - zzz) * 1000, 3) & " </font> 毫秒"
+        Dim endTime = Timer()
+        MsgsjLabel.Text = "<font color='#800000'> " & FormatNumber((endTime - startTime) * 1000, 3) & " </font> 毫秒"
         If Err.Number <> 0 Then ucdos.Text = "对不起，网页出现错误，请跟网站管理员联系。"
 
     End Sub

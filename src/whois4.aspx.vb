@@ -33,14 +33,14 @@ Public Class whois4  '中文通用域名
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Shangbiaoa, Shangbiaob As Integer
-        Dim lll As Object
+        Dim startTime As Object
         Dim shuzichangdu As Integer
         Dim bodys, url As String
         Dim Qtwebrequest As WebRequest
         Dim myhb As WebResponse
         Dim mystream As Stream
         Dim srmyurl As StreamReader
-        lll = DateAndTime.Timer()
+        startTime = DateAndTime.Timer()
         On Error Resume Next
         url = "http://cwhois.cnnic.net.cn/whois?value=" + System.Web.HttpUtility.UrlEncode(Session("sesDatacn"), System.Text.Encoding.GetEncoding("GB2312")) + System.Web.HttpUtility.UrlEncode(Session("sesDatacn1"), System.Text.Encoding.GetEncoding("GB2312")) + "&entity=domain"
         Qtwebrequest = WebRequest.Create(url)
@@ -77,9 +77,9 @@ Public Class whois4  '中文通用域名
             myvit.Text = ""
         End If
 
-        Dim myjs As Object
-        myjs = DateAndTime.Timer()
-        ElapsedLabel.Text = "<font color='#800000'> " + FormatNumber((myjs - lll) * 1000, 3) + " </font> 毫秒"
+        Dim endTime As Object
+        endTime = DateAndTime.Timer()
+        ElapsedLabel.Text = "<font color='#800000'> " + FormatNumber((endTime - startTime) * 1000, 3) + " </font> 毫秒"
         If Err.Number <> 0 Then '显示错误
             ucdos.Text = "对不起，网页出现错误，请跟网站管理员联系。"
         End If

@@ -37,14 +37,14 @@ Public Class whois5   '通用网址
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Shangbiaoa, Shangbiaob As Integer
-        Dim lll As Object
+        Dim startTime As Object
         Dim shuzichangdu As Integer
         Dim bodys, url As String
         Dim Qtwebrequest As WebRequest
         Dim myhb As WebResponse
         Dim mystream As Stream
         Dim srmyurl As StreamReader
-        lll = DateAndTime.Timer()
+        startTime = DateAndTime.Timer()
         On Error Resume Next
         url = "http://seal.cnnic.net.cn/queryserver?nameInfo=" + System.Web.HttpUtility.UrlEncode(Session("sesDatacn"), System.Text.Encoding.GetEncoding("GB2312")) + "&entityName=keyword"
         Qtwebrequest = WebRequest.Create(url)
@@ -90,9 +90,9 @@ Public Class whois5   '通用网址
             Label2.Text = "你查询的通用网址<font color='#FF0000'> " & System.Web.HttpUtility.HtmlEncode(Session("sesDatacn")) & " </font>限制注册..."
             myvit.Text = ""
         End If
-        Dim myjs As Object
-        myjs = DateAndTime.Timer()
-        ElapsedLabel.Text = "<font color='#800000'> " + FormatNumber((myjs - lll) * 1000, 3) + " </font> 毫秒"
+        Dim endTime As Object
+        endTime = DateAndTime.Timer()
+        ElapsedLabel.Text = "<font color='#800000'> " + FormatNumber((endTime - startTime) * 1000, 3) + " </font> 毫秒"
         If Err.Number <> 0 Then '显示错误
             ucdos.Text = "对不起，网页出现错误，请跟网站管理员联系。"
         End If

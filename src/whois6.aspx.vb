@@ -33,14 +33,14 @@ Public Class whois6
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Shangbiaoa, Shangbiaob As Integer
-        Dim lll As Object
+        Dim startTime As Object
         Dim shuzichangdu As Integer
         Dim bodys, url As String
         Dim Qtwebrequest As WebRequest
         Dim myhb As WebResponse
         Dim mystream As Stream
         Dim srmyurl As StreamReader
-        lll = DateAndTime.Timer()
+        startTime = DateAndTime.Timer()
         On Error Resume Next
         url = "http://customer.3721.com/newapply/newwhois.htm?name=" + System.Web.HttpUtility.UrlEncode(Session("3721"), System.Text.Encoding.GetEncoding("GB2312"))
         Qtwebrequest = WebRequest.Create(url)
@@ -71,9 +71,9 @@ Public Class whois6
             myvit.Text = ""
         End If
 
-        Dim myjs As Object
-        myjs = DateAndTime.Timer()
-        ElapsedLabel.Text = "<font color='#800000'> " + FormatNumber((myjs - lll) * 1000, 3) + " </font> 毫秒"
+        Dim endTime As Object
+        endTime = DateAndTime.Timer()
+        ElapsedLabel.Text = "<font color='#800000'> " + FormatNumber((endTime - startTime) * 1000, 3) + " </font> 毫秒"
         If Err.Number <> 0 Then '显示错误
             ucdos.Text = "对不起，网页出现错误，请跟网站管理员联系。"
         End If

@@ -104,12 +104,10 @@ Public Class WebForm3
             Response.Write("<script language=javascript>alert('你要查询的域名格式错:\n你查询的域名只能由字母、-及数字组成，-不能出现连续及不能出现在开头或结尾');window.location='index.aspx';</script>")
             '你输入的域名不是由字母、数字或字母及数字或-组成
         Else
-            Dim mytest As String
-            Dim wwwnetcn As String
-            Dim xxxx As String
-            Dim myfive As Integer
-            mytest = TextBox1.Text
-            wwwnetcn = mytest
+            Dim domain As String
+            Dim query As String
+            Dim nameLength As Integer
+            domain = TextBox1.Text
             ' The empty check comes after IsValid because a RegularExpressionValidator passes
             ' empty input.
             If TextBox1.Text = "" Then
@@ -119,57 +117,57 @@ Public Class WebForm3
                 ' The query starts with the name and "&big5=n", then gains "&ext=yes" per checked
                 ' box in this fixed order. For example, "abc" with com and cn checked gives
                 ' "abc&big5=n&com=yes&cn=yes".
-                xxxx = wwwnetcn & "&big5=n"
+                query = domain & "&big5=n"
 
                 If mycom.Checked = True Then
-                    xxxx = xxxx & "&com=yes"
+                    query = query & "&com=yes"
                 End If
                 If mynet.Checked = True Then
-                    xxxx = xxxx & "&net=yes"
+                    query = query & "&net=yes"
                 End If
                 If myorg.Checked = True Then
-                    xxxx = xxxx & "&org=yes"
+                    query = query & "&org=yes"
                 End If
                 If mycomcn.Checked = True Then
-                    xxxx = xxxx & "&comcn=yes"
+                    query = query & "&comcn=yes"
                 End If
                 If mynetcn.Checked = True Then
-                    xxxx = xxxx & "&netcn=yes"
+                    query = query & "&netcn=yes"
                 End If
                 If myorgcn.Checked = True Then
-                    xxxx = xxxx & "&orgcn=yes"
+                    query = query & "&orgcn=yes"
                 End If
                 If mycn.Checked = True Then
-                    xxxx = xxxx & "&cn=yes"
+                    query = query & "&cn=yes"
                 End If
                 If mycc.Checked = True Then
-                    xxxx = xxxx & "&cc=yes"
+                    query = query & "&cc=yes"
                 End If
                 If mytv.Checked = True Then
-                    xxxx = xxxx & "&tv=yes"
+                    query = query & "&tv=yes"
                 End If
                 If mybiz.Checked = True Then
-                    xxxx = xxxx & "&biz=yes"
+                    query = query & "&biz=yes"
                 End If
                 If myinfo.Checked = True Then
-                    xxxx = xxxx & "&info=yes"
+                    query = query & "&info=yes"
                 End If
                 If myname.Checked = True Then
-                    xxxx = xxxx & "&name=yes"
+                    query = query & "&name=yes"
                 End If
 
                 ' Len counts characters of the raw name. Names of one or two characters are
                 ' refused only when org, biz, info, cc or name is checked, so "ab" with only com
                 ' checked still goes through.
-                myfive = Len(wwwnetcn)
-                If myfive <= 2 And (myorg.Checked = True Or mybiz.Checked = True Or myinfo.Checked = True Or mycc.Checked = True Or myname.Checked = True) Then
+                nameLength = Len(domain)
+                If nameLength <= 2 And (myorg.Checked = True Or mybiz.Checked = True Or myinfo.Checked = True Or mycc.Checked = True Or myname.Checked = True) Then
                     Response.Write("<script language=javascript>alert('org | biz | info | cc | name 的域名最少要有三个字符组成!');window.location='index.aspx';</script>")
 
                 Else
                     ' The full check URL is kept in Session for whois1.aspx. The name is added
                     ' without URL encoding, so it relies on the validator holding it to letters,
                     ' digits and hyphens.
-                    Session("wwwnetcn") = "http://agentwhois.hichina.com/cgi-bin/Check.cgi?domain=" & xxxx & "&referer="
+                    Session("wwwnetcn") = "http://agentwhois.hichina.com/cgi-bin/Check.cgi?domain=" & query & "&referer="
                     Response.Redirect("whois1.aspx")
                 End If
             End If

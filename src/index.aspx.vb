@@ -30,11 +30,11 @@ Public Class admin
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置初始化页的用户代码
         TextBox1.Attributes.Add("onkeydown", "if(event.keyCode==13){event.keyCode=9,document.all.Button1.click();}")
-        Dim idm
-        idm = Request("id")
+        Dim rowId
+        rowId = Request("id")
         ' The delete runs before the listing, so a list built on the same request no longer shows
         ' the removed row.
-        If idm <> "" And Session("admin") <> "" Then
+        If rowId <> "" And Session("admin") <> "" Then
             '建立数据库连接
             Dim MyConnection As New OleDb.OleDbConnection
             Dim sqlCommand As OleDb.OleDbCommand, sqlstring As String
@@ -44,7 +44,7 @@ Public Class admin
             sqlstring = "Delete From 用户注册表 Where 编号=?"
             sqlCommand = New OleDb.OleDbCommand(sqlstring, MyConnection)
             sqlCommand.Parameters.Add(New OleDb.OleDbParameter("@编号", OleDb.OleDbType.Integer))
-            sqlCommand.Parameters("@编号").Value = idm
+            sqlCommand.Parameters("@编号").Value = rowId
             Try
                 sqlCommand.ExecuteNonQuery()
             Finally

@@ -86,13 +86,12 @@ Public Class RegisterPage
         End Try
 
         ' The mail server login and the From address both come from the same setting, 信箱名.
-        Dim sTemp1, FromMail, usernameM, psw, hosturl, Email, u As String
+        Dim sTemp1, usernameM, psw, hosturl, Email, subject As String
         hosturl = System.Configuration.ConfigurationSettings.AppSettings("STMP服务器")
         usernameM = System.Configuration.ConfigurationSettings.AppSettings("信箱名")
         psw = System.Configuration.ConfigurationSettings.AppSettings("信箱密码")
-        FromMail = System.Configuration.ConfigurationSettings.AppSettings("信箱名")
         Email = Text5.Value
-        u = "您注册的 " & domain_name & " 我们已经受理"
+        subject = "您注册的 " & domain_name & " 我们已经受理"
         sTemp1 = "<html> <head> <LINK href='http://www.domainservice.example/whois/index.css' type='text/css' rel='stylesheet'> </head> <body>"
         sTemp1 = sTemp1 + "<div align='center'>"
         sTemp1 = sTemp1 + "<table cellspacing='1' style='border-collapse: collapse' width='562' bgcolor='#000000' id='table1' height='195'>"
@@ -122,7 +121,7 @@ Public Class RegisterPage
 
 
         '加发Email
-        Jmail_Send(usernameM, psw, usernameM, Email, "您注册的域名通知", "您注册的域名通知", u, sTemp1, hosturl)
+        Jmail_Send(usernameM, psw, usernameM, Email, "您注册的域名通知", "您注册的域名通知", subject, sTemp1, hosturl)
         ' This runs whether or not the mail was sent, because the row is already stored by this
         ' point.
         Response.Write("<script language=javascript>alert('域名提交成功，谢谢使用我们的服务...');window.location='index.aspx';</script>")
